@@ -1,0 +1,20 @@
+Imports System.Windows.Input
+
+Imports Starter.Presentation.Messages.StarterWindow
+
+Namespace Messages.StarterWindow
+
+    ''' <summary>
+    ''' Two other SwitchCursorMessage classes exist; only the namespace tells them apart.
+    ''' </summary>
+    Public Class SwitchCursorMessage
+
+        Public Property Cursor As Cursor
+
+        Public Sub New(_Cursor As Cursor)
+            Me.Cursor = _Cursor
+        End Sub
+
+    End Class
+
+End Namespace

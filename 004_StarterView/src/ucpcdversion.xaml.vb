@@ -1,0 +1,9 @@
+Imports System.Windows.Controls
+
+''' <summary>
+''' Partial class for ucpcdversion.xaml; its bindings resolve against whatever DataContext the host
+''' assigns.
+''' </summary>
+Public Class UcPCDVersion
+
+End Class
