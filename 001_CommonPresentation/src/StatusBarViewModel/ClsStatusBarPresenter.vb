@@ -161,11 +161,11 @@ Namespace StatusBarViewModel
         <Browsable(False)> Protected _TooltipPCDConnect As String
         <Browsable(False)> Protected _TooltipPPConnect As String
 
-        Private _StatusBarItem0Visibility As Visibility = Windows.Visibility.Visible
-        Private _StatusBarItem1Visibility As Visibility = Windows.Visibility.Visible
-        Private _StatusBarItem2Visibility As Visibility = Windows.Visibility.Visible
-        Private _StatusBarItem3Visibility As Visibility = Windows.Visibility.Visible
-        Private _SliderVisibility As Visibility = Windows.Visibility.Visible
+        Private _StatusBarItem0Visibility As Visibility = System.Windows.Visibility.Visible
+        Private _StatusBarItem1Visibility As Visibility = System.Windows.Visibility.Visible
+        Private _StatusBarItem2Visibility As Visibility = System.Windows.Visibility.Visible
+        Private _StatusBarItem3Visibility As Visibility = System.Windows.Visibility.Visible
+        Private _SliderVisibility As Visibility = System.Windows.Visibility.Visible
         ''' <summary>
         ''' 100 means 100 percent and matches the identity scale of the default ScaleTransform.
         ''' </summary>
@@ -290,7 +290,7 @@ Namespace StatusBarViewModel
                     Application.Current.Resources("AppStatusBar") = Me
                 End If
 
-                Hauptaktivität.Visibility = Windows.Visibility.Visible 'Sichtbar machen
+                Hauptaktivität.Visibility = System.Windows.Visibility.Visible 'Sichtbar machen
 
                 ' Both progress bars start hidden and the texts start empty. The cancel command
                 ' resets them the same way.

@@ -15,7 +15,7 @@ Namespace StatusBarViewModel
         Public Sub New()
 
             Try
-                _Visibility = windows.Visibility.Visible
+                _Visibility = System.Windows.Visibility.Visible
             Catch ex As Exception
 
                 MessageBox.Show(ex.Message, "ViewModel_TextBox - Sub New()", MessageBoxButton.OK, MessageBoxImage.Warning)

@@ -30,5 +30,10 @@ Public Enum PropertyOrderSource
 	''' Property order is determined alphabetically.
 	''' </summary>
 	Alphabetical
+
+	''' <summary>
+	''' Property order is the declaration order reversed.
+	''' </summary>
+	ReverseDeclaredOrder
 End Enum
 End Namespace

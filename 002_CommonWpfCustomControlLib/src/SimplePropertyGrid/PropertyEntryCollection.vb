@@ -181,6 +181,8 @@ Namespace SimplePropertyGrid
             Select Case _orderSource
                 Case PropertyOrderSource.Declaration
                     lOrdered = _allEntries
+                Case PropertyOrderSource.ReverseDeclaredOrder
+                    lOrdered = Enumerable.Reverse(_allEntries)
                 Case PropertyOrderSource.Alphabetical
                     lOrdered = _allEntries.OrderBy(Function(e) e.DisplayName, StringComparer.CurrentCultureIgnoreCase)
                 Case Else ' AttributeThenDeclaration

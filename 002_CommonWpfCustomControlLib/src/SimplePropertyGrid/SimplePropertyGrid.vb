@@ -22,7 +22,7 @@ Namespace SimplePropertyGrid
 '''     custom behaviour.
 '''   * Expanded categories can be persisted per <see cref="PersistenceKey"/>.
 ''' </summary>
-<TemplatePart(Name:=PartItemsControl, Type:=GetType(ItemsControl))>
+<TemplatePart(Name:=SimplePropertyGrid.PartItemsControl, Type:=GetType(ItemsControl))>
 Public Class SimplePropertyGrid
     Inherits Control
 
