@@ -104,11 +104,11 @@ namespace Starter.DataAccessCopyPCDFiles
                 // returned.
                 boRet = true;
             }
-            catch (Exception)
+            catch (Exception ex)
             {
                 // The message shows both folders so the failing path can be seen; the exception
-                // itself is dropped and the method returns false.
-                MessageBox.Show(strMessage + "\r\n\r\n" + CopyFrom + " '" + SelectedPCDVersion.SettingsDir + "'" + "\r\n" + CopyTo + " '" + PCDInfo.PcdUserFilesFolder + "'" + "\r\n\r\n", strCaption, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                // message fills the text's {0}, and the method returns false.
+                MessageBox.Show(string.Format(strMessage, ex.Message) + "\r\n\r\n" + CopyFrom + " '" + SelectedPCDVersion.SettingsDir + "'" + "\r\n" + CopyTo + " '" + PCDInfo.PcdUserFilesFolder + "'" + "\r\n\r\n", strCaption, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
 
             return boRet;
