@@ -111,7 +111,7 @@ Class LaunchPCD
             If PCDExecutableName.Contains("PCDLRN.EXE") Then
 
                 If IsPCDProcessRunning() Then
-                    Dim Message As String = $"{Localize.Message.ErrorPCDIsRunningAlready}{Environment.NewLine}{Environment.NewLine}{Localize.Message.IsItSaveToCloseThisPCDInstance}"
+                    Dim Message As String = $"{String.Format(Localize.Message.ErrorPCDIsRunningAlready, PCDFile.Name)}{Environment.NewLine}{Environment.NewLine}{Localize.Message.IsItSaveToCloseThisPCDInstance}"
                     Dim IconFilePath As New Uri("pack://application:,,,/Starter.Presentation;component/Images/StarterIcon.png", UriKind.Absolute)
                     Dim StarterIcon_ImageSource As ImageSource
                     Dim BitmapImage As New BitmapImage()
@@ -251,7 +251,7 @@ Class LaunchPCD
     ''' post commands. Exceptions are caught here, so the completion handler still takes its normal
     ''' path and starts the timers.
     ''' </summary>
-    Private Sub bwAsync_DoWork(sender As Object, e As ComponentModel.DoWorkEventArgs)
+    Private Sub bwAsync_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
         Try
             AsyncWorker.ReportProgress(1)
 

@@ -128,6 +128,17 @@ Public Class PCDVersionView
         End Set
     End Property
 
+    Public Property StartupOptions As String
+        Get
+            Return PCDVersion.StartupOptions
+        End Get
+        Set(value As String)
+            PCDVersion.StartupOptions = value
+            SetProperty(PCDVersion.StartupOptions, value)
+            OnPropertyChanged()
+        End Set
+    End Property
+
     <Required>
     Public Property InstallDir As String
         Get

@@ -876,7 +876,7 @@ Public Class StarterViewModel
                         End If
 
                         ' The Windows Forms screen data is used only for the trace lines below.
-                        Dim PrimarySreen As Drawing.Rectangle = Forms.Screen.PrimaryScreen.WorkingArea
+                        Dim PrimarySreen As System.Drawing.Rectangle = Forms.Screen.PrimaryScreen.WorkingArea
                         Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "ArbeitsBereich", ArbeitsBereich.Left, ArbeitsBereich.Top, ArbeitsBereich.Width, ArbeitsBereich.Height))
                         Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "PrimaryScreen", PrimarySreen.Left, PrimarySreen.Top, PrimarySreen.Width, PrimarySreen.Height))
                         Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "MainWindow", MainWindow.Left, MainWindow.Top, MainWindow.Width, MainWindow.Height))
