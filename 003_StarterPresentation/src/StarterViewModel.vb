@@ -127,6 +127,7 @@ Public Class StarterViewModel
             SettingsWriter = New XMLSettingsWriter
 
             WartenAufPCDFensterPresenter = New WartenAufPCDFensterViewModel(Me)
+            WaitForLaunchOfPCDViewModel = New WaitForLaunchOfPCDViewModel(Me)
             ' This needs both Localize and Settings, so it must stay after both are assigned.
             ValidateStandardVersionsFile()
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Partial class for ucpcdversionopenfolders.xaml; its two buttons declare no Click handler or
-''' command.
+''' Partial class for ucpcdversionopenfolders.xaml; its two buttons open the part programs and the
+''' user files folder of the selected version through CommandOpenFolder.
 ''' </summary>
 Public Class UcPCDVersionOpenFolders
 
