@@ -220,7 +220,7 @@ Namespace Starter.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Executable Files (*.exe)|*.exe|All Files (*.*)|*.*.
+        '''  Looks up a localized string similar to Executable Files.
         '''</summary>
         Public Shared ReadOnly Property filterExecutableFileDialog() As String
             Get
@@ -229,7 +229,7 @@ Namespace Starter.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to All Files (*.*)|(*.*).
+        '''  Looks up a localized string similar to Version Files.
         '''</summary>
         Public Shared ReadOnly Property filterFileDialog() As String
             Get
@@ -238,7 +238,7 @@ Namespace Starter.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Shell Command Files (*.ss)|*.ss|Text Files (*.txt)|*.txt|All Files (*.*)|*.*.
+        '''  Looks up a localized string similar to Shell Command Files.
         '''</summary>
         Public Shared ReadOnly Property filterShellCommandFileDialog() As String
             Get
@@ -867,7 +867,7 @@ Namespace Starter.Resources
         End Property
         
         '''<summary>
-        '''  Looks up a localized string similar to Executable Files (*.exe)|*.exe|All Files (*.*)|*.
+        '''  Looks up a localized string similar to Bitte wählen Sie die ausführbare Datei..
         '''</summary>
         Public Shared ReadOnly Property ucPCDVersionPCDLRNEXEFileDialogDescription() As String
             Get
