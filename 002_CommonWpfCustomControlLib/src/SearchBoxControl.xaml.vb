@@ -76,4 +76,15 @@ Partial Public Class SearchBoxControl
     End Set
   End Property
 
+  ''' <summary>
+  ''' Lists the suggestions of the DataContext's ISuggestionProvider for the typed filter. A provider
+  ''' with a SearchOnComments property (SearchProviderBase) gets this control's value first.
+  ''' </summary>
+  Private Sub FilterBox_TextChanged(sender As Object, e As TextChangedEventArgs)
+    Dim provider = TryCast(DataContext, AutoCompleteTextBox.Editors.ISuggestionProvider)
+    If provider Is Nothing Then Return
+    provider.GetType().GetProperty("SearchOnComments")?.SetValue(provider, SearchOnComments)
+    SuggestionList.ItemsSource = provider.GetSuggestions(FilterBox.Text)
+  End Sub
+
 End Class
