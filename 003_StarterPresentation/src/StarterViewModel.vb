@@ -404,7 +404,7 @@ Public Class StarterViewModel
         End Set
     End Property
 
-    Private _ForegroundBrush As Brush = Brushes.LightGoldenrodYellow
+    Private _ForegroundBrush As Brush = Brushes.Black
     Public Property ForegroundBrush As Brush
         Get
             Return _ForegroundBrush
@@ -649,7 +649,6 @@ Public Class StarterViewModel
             ' about to leave the list.
             SelectedPCDVersionView = Nothing
             Dim PCDVersionViewListHelper As MTObservableCollection(Of PCDVersionView) = GetPCDVersionViewList()
-            SelectedPCDVersionView = PCDVersionViewList.FirstOrDefault
             ' The list instance is cleared and refilled rather than replaced, because
             ' PCDVersionListCollectionView was built over this exact instance. Assigning a new
             ' collection to PCDVersionViewList would leave the view showing the old one.
@@ -658,6 +657,7 @@ Public Class StarterViewModel
             For Each item As PCDVersionView In PCDVersionViewListHelper
                 PCDVersionViewList.Add(item)
             Next
+            SelectedPCDVersionView = PCDVersionViewList.FirstOrDefault
             ' basiert auf https://stackoverflow.com/questions/22675367/mtobservablecollection-not-updating-datagrid-items
             PCDVersionListCollectionView.Refresh()
             WeakReferenceMessenger.Default.Send(ArrowCursorMessage)

@@ -19,7 +19,11 @@ Public Class PCDVersions
         MyBase.New(versions)
     End Sub
 
+    ''' <summary>
+    ''' A file that was never written gives an empty list.
+    ''' </summary>
     Public Shared Function XmlDeserialize(fileName As String) As PCDVersions
+        If Not File.Exists(fileName) Then Return New PCDVersions
         Using reader As New StreamReader(fileName)
             Return CType(Serializer.Deserialize(reader), PCDVersions)
         End Using

@@ -28,9 +28,7 @@ Public Class XMLVersionReader
     ''' An empty list when the file does not exist yet.
     ''' </summary>
     Public Function GetPcdmisVersions() As PCDVersions Implements IVersionReader.GetPcdmisVersions
-        Dim file = FilePath
-        If Not IO.File.Exists(file) Then Return New PCDVersions
-        Return PCDVersions.XmlDeserialize(file)
+        Return PCDVersions.XmlDeserialize(FilePath)
     End Function
 
     ''' <summary>

@@ -25,10 +25,12 @@ Public Class XMLFileTests
     End Sub
 
     <Fact>
-    Public Sub Versions_WrittenAreReadBackInOrder_EmptyFieldsAsEmptyStrings()
+    Public Sub Versions_WrittenAreReadBackInOrder_EmptyFieldsAsEmptyStrings_MissingFileGivesEmptyList()
         TempAppData.Use()
         Dim reader As New XMLVersionReader(New XMLSettingsReader)
         Assert.Empty(reader.GetPcdmisVersions())
+        ' Switching the standard file off loads the own file directly, which may never have been written.
+        Assert.Empty(PCDVersions.XmlDeserialize(reader.FilePath))
 
         Dim first As New PCDVersion("2019 R1", "/o", "C:\PCD\PCDLRN.EXE", "C:\Probes", "C:\PP", "C:\Sub", "C:\Set", "C:\cmd.txt") With {.IsCommandFileEnabled = True}
         Dim versions As New PCDVersions(New List(Of PCDVersion) From {first, New PCDVersion("*New", "", "", "", "", "", "", "")})
