@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Starter.Common
 
 ''' <summary>
