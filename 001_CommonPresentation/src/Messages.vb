@@ -192,7 +192,7 @@ Public Class UpdateHauptaktivität
     )
 
         Const ConstProcedureName As String = "Sub New()"
-        Dim ProcedureName As String = $"NameOf(UpdateHauptaktivität) - {ConstProcedureName}"
+        Dim ProcedureName As String = $"{NameOf(UpdateHauptaktivität)} - {ConstProcedureName}"
         Try
 
             ' Both values are stored as given. A Nothing presenter only fails when the listener

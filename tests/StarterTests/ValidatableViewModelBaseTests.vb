@@ -21,6 +21,7 @@ Public Class ValidatableViewModelBaseTests
         End Property
 
         Private _file As String
+        <Required(ErrorMessage:="Datei fehlt")>
         Public Property File As String
             Get
                 Return _file
@@ -64,6 +65,10 @@ Public Class ValidatableViewModelBaseTests
         Finally
             IO.File.Delete(existing)
         End Try
+
+        ' A cleared field runs the attribute validation instead of failing.
+        vm.File = Nothing
+        Assert.Equal({"Datei fehlt"}, vm.GetErrors("File").Cast(Of String)())
     End Sub
 
 End Class

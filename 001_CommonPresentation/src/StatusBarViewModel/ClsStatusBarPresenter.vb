@@ -362,6 +362,7 @@ Namespace StatusBarViewModel
                                                                                             ' Without a source the cancel call is skipped, but
                                                                                             ' the status bar below is still reset.
                                                                                             CancellationTokenSource?.Cancel()
+                                                                                            OnPropertyChanged("CanCancelOperation")
                                                                                             Trace.WriteLine($"User requested cancellation via StatusBar")
                                                                                             ' Falls back to the built-in text when the resource
                                                                                             ' is missing or is not a string.

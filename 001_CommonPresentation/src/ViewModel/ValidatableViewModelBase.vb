@@ -66,15 +66,20 @@ Namespace ViewModel
 
             ' An empty path is checked only by the property's validation attributes. A non-empty
             ' path is checked only for existence, so the attributes are skipped. A relative path
-            ' resolves against the current directory, and a directory path counts as missing.
-            If String.IsNullOrEmpty(value.ToString) Then
+            ' resolves against the current directory, and a directory path counts as missing. A path
+            ' that FileInfo rejects is reported with its message.
+            If String.IsNullOrEmpty(value?.ToString) Then
                 Validator.TryValidateProperty(value, context, results)
             Else
-                Dim file As New FileInfo(value.ToString)
+                Try
+                    Dim file As New FileInfo(value.ToString)
 
-                If Not file.Exists Then
-                    results.Add(New ValidationResult("File does not exist"))
-                End If
+                    If Not file.Exists Then
+                        results.Add(New ValidationResult("File does not exist"))
+                    End If
+                Catch ex As Exception
+                    results.Add(New ValidationResult(ex.Message))
+                End Try
             End If
             If results.Any() Then
                 _errors(propertyName) = results.[Select](Function(c) c.ErrorMessage).ToList()
