@@ -199,7 +199,9 @@ Public Class UcCircularProgressRing
 		If Double.IsNaN(speed) OrElse Double.IsInfinity(speed) OrElse speed <= 0 Then speed = 1.0
 
 		Dim segs As Integer = Math.Max(1, Me.SegmentCount)
-		Dim ratio As Double = Math.Max(0.05, Math.Min(0.95, Me.SegmentFillRatio))
+		Dim rawRatio = Me.SegmentFillRatio
+		If Double.IsNaN(rawRatio) OrElse Double.IsInfinity(rawRatio) Then rawRatio = 0.4
+		Dim ratio As Double = Math.Max(0.05, Math.Min(0.95, rawRatio))
 
 		Dim segLength As Double = BaseCircumference / segs
 		Dim dashLength As Double = segLength * ratio

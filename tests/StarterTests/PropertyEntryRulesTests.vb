@@ -32,6 +32,8 @@ Public Class PropertyEntryRulesTests
 
         <NumericRange(0, 2), NumericIncrement(0.25)>
         Public Property Tolerance As Double = 1.9
+        <NumericIncrement(0.00001)>
+        Public Property Fine As Double
         <NumericIncrement(0)>
         Public Property Count As Integer
         <VisibleWhen(NameOf(Kind), 1)>
@@ -56,6 +58,8 @@ Public Class PropertyEntryRulesTests
         Assert.Equal(2.0, part.Tolerance)
         tolerance.DecrementCommand.Execute(Nothing)
         Assert.Equal(1.75, part.Tolerance)
+        Entry(part, NameOf(Part.Fine)).IncrementCommand.Execute(Nothing)
+        Assert.Equal(0.00001, part.Fine)
         Assert.False(Entry(part, NameOf(Part.Count)).HasSpinner)
     End Sub
 

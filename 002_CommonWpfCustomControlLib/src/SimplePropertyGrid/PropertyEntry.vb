@@ -425,7 +425,7 @@ Namespace SimplePropertyGrid
         ''' <summary>
         ''' Counts fractional digits of the round-trip ("R") text, adjusting for an exponent.
         ''' Example: 0.25 gives 2. "1.5E-05" gives 1 - (-5) = 6. "1.5E+20" gives 1 - 20, which is
-        ''' clamped to 0.
+        ''' clamped to 0. "1E-05" has no dot and gives 0 - (-5) = 5.
         ''' </summary>
         Private Shared Function GetDecimalDigits(ByVal value As Double) As Integer
             ' NaN and infinities have no digit count and would otherwise produce text without a
@@ -435,10 +435,11 @@ Namespace SimplePropertyGrid
             End If
             Dim text As String = Math.Abs(value).ToString("R", CultureInfo.InvariantCulture)
             Dim dotIndex As Integer = text.IndexOf("."c)
-            If dotIndex < 0 Then
-                Return 0
-            End If
             Dim expIndex As Integer = text.IndexOfAny(New Char() {"e"c, "E"c})
+            If dotIndex < 0 Then
+                ' "100" and "1E-05" have no fractional digits before the exponent.
+                dotIndex = If(expIndex < 0, text.Length, expIndex) - 1
+            End If
             Dim digits As Integer = If(expIndex < 0, text.Length, expIndex) - dotIndex - 1
             If expIndex >= 0 Then
                 Dim exponent As Integer = 0

@@ -933,8 +933,8 @@ Public Class SimplePropertyGrid
     End Sub
 
     ''' <summary>
-    ''' The file is built from the groups in Groups at save time, not from ExpandedCategories. Names
-    ''' in the list that have no group in Groups at that moment are not written.
+    ''' The file is built from the groups in Groups at save time. Names in ExpandedCategories that
+    ''' have no group in Groups at that moment (hidden by the search) are written too.
     ''' </summary>
     Private Sub SavePersistedExpandedCategories()
         Dim file = GetPersistenceFilePath()
@@ -963,6 +963,14 @@ Public Class SimplePropertyGrid
             ' marker would wipe out valid state and cause the next load to
             ' collapse everything.
             If Not hasGroups Then Return
+            If ExpandedCategories IsNot Nothing Then
+                For Each name As String In ExpandedCategories
+                    If Not String.IsNullOrEmpty(name) AndAlso Not expanded.Contains(name) AndAlso
+                       Not Groups.Any(Function(g) g IsNot Nothing AndAlso g.Name = name) Then
+                        expanded.Add(name)
+                    End If
+                Next
+            End If
 
             ' An empty list is written as the marker so the next load collapses everything instead
             ' of keeping the defaults.

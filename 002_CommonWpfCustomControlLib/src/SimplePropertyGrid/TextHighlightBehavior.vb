@@ -111,11 +111,18 @@ Public NotInheritable Class TextHighlightBehavior
 
 			If i > idx Then tb.Inlines.Add(New Run(text.Substring(idx, i - idx)))
 
-			Dim r As New Run(text.Substring(i, search.Length)) With {.Background = bg, .Foreground = fg}
+			' The culture-aware match can differ in length from the search, for example a
+			' precomposed "é" against "e" and a combining accent, so it is measured in the text.
+			Dim matchLength = 1
+			While i + matchLength < text.Length AndAlso Not String.Equals(text.Substring(i, matchLength), search, comp)
+				matchLength += 1
+			End While
+
+			Dim r As New Run(text.Substring(i, matchLength)) With {.Background = bg, .Foreground = fg}
 			tb.Inlines.Add(r)
-			' The search string is non-empty here, so idx always advances and the loop ends. A
+			' The match is at least one character long, so idx always advances and the loop ends. A
 			' match at the very end leaves no trailing plain run.
-			idx = i + search.Length
+			idx = i + matchLength
 		End While
 	End Sub
 End Class
