@@ -155,29 +155,31 @@ Class LaunchPCD
                 Dim MachineFile As String = SelectedPCDVersion.ComandFile
 
                 If My.Computer.FileSystem.FileExists(MachineFile) Then
-                    Dim MachineFileInputStream As New FileStream(path:=MachineFile, mode:=FileMode.Open, access:=FileAccess.Read, share:=FileShare.Read)
-                    Dim MachineFileStreamReader As New StreamReader(MachineFileInputStream)
-                    While Not MachineFileStreamReader.EndOfStream
-                        Dim _SingleMachineFileLine As String = ""
-                        _SingleMachineFileLine = MachineFileStreamReader.ReadLine()
-                        Dim SingleMachineFileLine As String = _SingleMachineFileLine
-                        SingleMachineFileLine.Trim()
-                        ' Skips comment lines starting with "#", empty lines, and lines beginning
-                        ' with a space, tab or control character. Commands must start in the first
-                        ' column.
-                        If Not SingleMachineFileLine.StartsWith("#") And Not _SingleMachineFileLine.StartsWith(" ") And Not _SingleMachineFileLine.StartsWith(vbTab) And Not _SingleMachineFileLine.StartsWith(Chr(13)) And Not _SingleMachineFileLine.StartsWith(Chr(0)) And Not _SingleMachineFileLine.StartsWith(Chr(10)) And Not _SingleMachineFileLine.StartsWith(Chr(11)) And SingleMachineFileLine.Length > 0 Then
-                            ' The prefix is case-sensitive and needs the trailing space. For
-                            ' example "$POSTPROCESS copy a b" queues "copy a b" to run after the
-                            ' launch.
-                            If _SingleMachineFileLine.StartsWith("$POSTPROCESS ") Then
-                                Dim PostProcessCommandLine As String = _SingleMachineFileLine.Replace("$POSTPROCESS ", "")
-                                ShellCommandsToPostProcessed.Add(PostProcessCommandLine)
-                            Else
-                                ' Every other line runs before the launch, in file order.
-                                PreProcessCommandLines.Add(_SingleMachineFileLine)
-                            End If
-                        End If
-                    End While
+                    Using MachineFileInputStream As New FileStream(path:=MachineFile, mode:=FileMode.Open, access:=FileAccess.Read, share:=FileShare.Read)
+                        Using MachineFileStreamReader As New StreamReader(MachineFileInputStream)
+                            While Not MachineFileStreamReader.EndOfStream
+                                Dim _SingleMachineFileLine As String = ""
+                                _SingleMachineFileLine = MachineFileStreamReader.ReadLine()
+                                Dim SingleMachineFileLine As String = _SingleMachineFileLine
+                                SingleMachineFileLine.Trim()
+                                ' Skips comment lines starting with "#", empty lines, and lines beginning
+                                ' with a space, tab or control character. Commands must start in the first
+                                ' column.
+                                If Not SingleMachineFileLine.StartsWith("#") And Not _SingleMachineFileLine.StartsWith(" ") And Not _SingleMachineFileLine.StartsWith(vbTab) And Not _SingleMachineFileLine.StartsWith(Chr(13)) And Not _SingleMachineFileLine.StartsWith(Chr(0)) And Not _SingleMachineFileLine.StartsWith(Chr(10)) And Not _SingleMachineFileLine.StartsWith(Chr(11)) And SingleMachineFileLine.Length > 0 Then
+                                    ' The prefix is case-sensitive and needs the trailing space. For
+                                    ' example "$POSTPROCESS copy a b" queues "copy a b" to run after the
+                                    ' launch.
+                                    If _SingleMachineFileLine.StartsWith("$POSTPROCESS ") Then
+                                        Dim PostProcessCommandLine As String = _SingleMachineFileLine.Replace("$POSTPROCESS ", "")
+                                        ShellCommandsToPostProcessed.Add(PostProcessCommandLine)
+                                    Else
+                                        ' Every other line runs before the launch, in file order.
+                                        PreProcessCommandLines.Add(_SingleMachineFileLine)
+                                    End If
+                                End If
+                            End While
+                        End Using
+                    End Using
 
                     If PreProcessCommandLines.Count > 0 Then Trace.WriteLine($"{conMethodName} - PreProcessCommandLines = {PreProcessCommandLines.Count}")
                 End If
@@ -295,11 +297,17 @@ Class LaunchPCD
                     Trace.WriteLine("Postprocess command timed out before exit.")
                 End If
 
-                ' A timeout or non-zero exit runs the line again through Shell, which starts it as
-                ' a program without cmd.exe. With a 5000 ms timeout one command can therefore take
-                ' up to 10 s.
-                If Not exited OrElse exitCode <> 0 Then
-                    Shell(sPostProcessCommand, AppWinStyle.NormalFocus, True, iTimeoutPostPCDMIS)
+                ' A line that cmd.exe does not recognise (exit code 9009) ran nothing, so it is
+                ' started once more through Shell, as a program without cmd.exe. A timeout or
+                ' another exit code is not run again. With a 5000 ms timeout one command can
+                ' therefore take up to 10 s. If Shell fails too, the remaining commands still run.
+                If exited AndAlso exitCode = 9009 Then
+                    Try
+                        Shell(sPostProcessCommand, AppWinStyle.NormalFocus, True, iTimeoutPostPCDMIS)
+                    Catch ex As Exception
+                        MessageBox.Show(ex.Message)
+                        Trace.WriteLine(ex.Message)
+                    End Try
                 End If
             Next
 

@@ -609,13 +609,14 @@ Public Class PCDVersionView
                                                                                   .UseShellExecute = True,
                                                                                   .Verb = "runas"
                                                                                   })
+
+                                                 StarterViewModel.CloseDialog()
+
+                                                 ' Exit(0) ends the whole launcher process right after
+                                                 ' the dialog is closed. Without a folder the launcher
+                                                 ' stays open.
+                                                 System.Environment.Exit(0)
                                              End If
-
-                                             StarterViewModel.CloseDialog()
-
-                                             ' Exit(0) ends the whole launcher process right after
-                                             ' the dialog is closed.
-                                             System.Environment.Exit(0)
 
                                          Catch ex As Exception
                                              MessageBox.Show(ex.Message, conMethodHeader, MessageBoxButton.OK,

@@ -527,7 +527,7 @@ Public Class StarterViewModel
         Dim sMessageHeader = String.Format("{0} - {1}", ConstClassName, "SystemEvents_DisplaySettingsChanged")
         Try
             Trace.WriteLine(sMessageHeader)
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
         Catch ex As Exception
             MessageBox.Show(ex.Message, sMessageHeader, MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
@@ -641,9 +641,12 @@ Public Class StarterViewModel
         Dim ArrowCursorMessage As New Messages.SetupStarterWindow.ChangeCursorMessage(Cursors.Arrow)
         Try
             WeakReferenceMessenger.Default.Send(WaitCursorMessage)
+            ' The file is read before the current list is cleared, so a file that fails to load
+            ' leaves the list as it is.
+            Dim loadedVersions = PCDVersions.XmlDeserialize(dateiname)
             PCDVersions.Clear()
 
-            PCDVersions = PCDVersions.XmlDeserialize(dateiname)
+            PCDVersions = loadedVersions
 
             ' The selection is cleared first, which unhooks ErrorsChanged from a view that is
             ' about to leave the list.
@@ -860,10 +863,10 @@ Public Class StarterViewModel
                         If MainWindow IsNot Nothing Then
                             MainWindow.Left = ArbeitsBereich.Left
                             ' The window is docked to the bottom of the work area. For example, a
-                            ' work area 1040 high and a window 300 high give Top = 740.
-                            MainWindow.Top = ArbeitsBereich.Height - e.NewSize.Height
+                            ' work area from 0 to 1040 and a window 300 high give Top = 740.
+                            MainWindow.Top = ArbeitsBereich.Bottom - e.NewSize.Height
                             Me.Top = MainWindow.Top
-                            Trace.WriteLine(String.Format("{0} MainWindow.Top= ArbeitsBereich.Height({1}) - e.NewSize.Height({2})", sMessageHeader, ArbeitsBereich.Height, e.NewSize.Height))
+                            Trace.WriteLine(String.Format("{0} MainWindow.Top= ArbeitsBereich.Bottom({1}) - e.NewSize.Height({2})", sMessageHeader, ArbeitsBereich.Bottom, e.NewSize.Height))
                             ' A maximised window is resized to the full work area and returned to
                             ' Normal, so its size stays under this code's control.
                             If MainWindow.WindowState = WindowState.Maximized Then
@@ -1142,10 +1145,9 @@ Public Class StarterViewModel
                                                                       sdWriter.SerializePcdmisVersionsToXMLFile(PCDVersions)
                                                                       ' The selection saved when setup opened is restored
                                                                       ' here, and the setter recomputes the last-used
-                                                                      ' index against the reordered list. A removed entry
-                                                                      ' is no longer in the list, so IndexOf gives -1 for
-                                                                      ' it.
-                                                                      If SeletectedPCDVersionStorage IsNot Nothing Then SelectedPCDVersionView = SeletectedPCDVersionStorage
+                                                                      ' index against the reordered list. If that entry was
+                                                                      ' removed in setup, the first entry is selected.
+                                                                      If SeletectedPCDVersionStorage IsNot Nothing Then SelectedPCDVersionView = If(PCDVersionViewList.Contains(SeletectedPCDVersionStorage), SeletectedPCDVersionStorage, PCDVersionViewList.FirstOrDefault)
                                                                       Dim message = New Messages.SetupStarterWindow.CloseDialogMessage("Close")
                                                                       WeakReferenceMessenger.Default.Send(message)
 
@@ -1274,8 +1276,9 @@ Public Class StarterViewModel
                                                              Dim sMessageHeader = String.Format("{0} - {1}", ConstClassName, "CommandNachRechts")
                                                              Try
                                                                  Dim myIndex As Integer = PCDVersionViewList.IndexOf(SelectedPCDVersionView)
-                                                                 ' The last entry stays where it is.
-                                                                 If myIndex < PCDVersionViewList.Count - 1 Then
+                                                                 ' The last entry stays where it is, and nothing moves
+                                                                 ' without a selection.
+                                                                 If myIndex >= 0 AndAlso myIndex < PCDVersionViewList.Count - 1 Then
                                                                      PCDVersionViewList.Move(myIndex, myIndex + 1)
                                                                      PCDVersionListCollectionView.Refresh()
                                                                  End If
