@@ -302,7 +302,7 @@ Public Class MessageListener
                                                               msg.DialogResult = win.ShowDialog()
 
                                                               If msg.DialogResult Then
-                                                                  Debugger.Break()
+                                                                  If Debugger.IsAttached Then Debugger.Break()
                                                               End If
 
                                                           Catch ex As Exception
@@ -315,10 +315,11 @@ Public Class MessageListener
         Messenger.Register(Of OkInSelectColorWindowMessage)(Me, Sub(r, msg)
                                                                     Dim proc As String = String.Format("{0} - {1}", ConstClassName, NameOf(OkInSelectColorWindowMessage))
                                                                     Try
-                                                                        ' With no picker open, Close is skipped but
-                                                                        ' DialogResult is still set.
+                                                                        ' With no picker open, nothing is closed but
+                                                                        ' DialogResult is still set. Setting the picker's
+                                                                        ' DialogResult closes it, and its ShowDialog returns True.
                                                                         Dim colorPicker = Application.Current.Windows.OfType(Of ColorPickerWindow).SingleOrDefault
-                                                                        colorPicker?.Close()
+                                                                        If colorPicker IsNot Nothing Then colorPicker.DialogResult = True
                                                                         ' The result goes into this OK message only. The
                                                                         ' SelectColorMessage gets its value from ShowDialog.
                                                                         msg.DialogResult = True

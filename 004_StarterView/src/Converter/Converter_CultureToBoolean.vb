@@ -59,7 +59,7 @@ Namespace Converter
         ''' </summary>
         ''' <returns>Immer Exception</returns>
         Public Function ConvertBack(ByVal value As Object, ByVal targetType As System.Type, ByVal parameter As Object, ByVal culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.ConvertBack
-            Return New NotImplementedException("Converter_CultureToBoolean - ConvertBack()")
+            Throw New NotImplementedException("Converter_CultureToBoolean - ConvertBack()")
         End Function
     End Class
 End Namespace
