@@ -10,9 +10,7 @@ Public Class LocalizeValidation
     End Sub
     Public ReadOnly Property FührendeLeerzeichenNichtZulässig As String
         Get
-            ' Reads the same "FileDoesntExist" key as DateiNichtVorhanden, so both properties
-            ' return the same text.
-            Return Starter.Resources.PCDStarter.ResourceManager.GetString("FileDoesntExist", Threading.Thread.CurrentThread.CurrentUICulture)
+            Return Starter.Resources.PCDStarter.ResourceManager.GetString("LeadingSpacesNotAllowed", Threading.Thread.CurrentThread.CurrentUICulture)
         End Get
     End Property
     Public ReadOnly Property DateiNichtVorhanden As String
