@@ -1,7 +1,7 @@
 Imports System.Windows.Controls
 
 ''' <summary>
-''' Partial class for ucpcdversion.xaml; its bindings resolve against whatever DataContext the host
+''' Partial class for UcPCDVersion.xaml; its bindings resolve against whatever DataContext the host
 ''' assigns.
 ''' </summary>
 Public Class UcPCDVersion

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Partial class for ucpcdversionopenfolders.xaml; its two buttons open the part programs and the
+''' Partial class for UcPCDVersionOpenFolders.xaml; its two buttons open the part programs and the
 ''' user files folder of the selected version through CommandOpenFolder.
 ''' </summary>
 Public Class UcPCDVersionOpenFolders
