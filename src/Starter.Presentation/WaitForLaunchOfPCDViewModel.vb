@@ -4,7 +4,6 @@ Imports System.ComponentModel
 Imports System.Windows
 Imports CommunityToolkit.Mvvm.Messaging
 Imports Starter.Common
-Imports Starter.Common.Constants
 Imports Starter.Presentation.Messages
 Imports Starter.PresentationHelper
 

@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Windows
-Imports Starter.Presentation.SetupStarterViewModel
 Imports Starter.Presentation
 
 ''' <summary>

@@ -1,7 +1,5 @@
 Imports System.Windows
 
-Imports Starter.Presentation.Messages.StarterWindow
-
 Namespace Messages
 
     Namespace StarterWindow

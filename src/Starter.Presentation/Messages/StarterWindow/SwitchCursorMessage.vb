@@ -1,7 +1,5 @@
 Imports System.Windows.Input
 
-Imports Starter.Presentation.Messages.StarterWindow
-
 Namespace Messages.StarterWindow
 
     ''' <summary>
