@@ -27,7 +27,7 @@ Public Class StarterViewModel
     ''' This holds the selection at the moment setup opened, and it is restored when setup is
     ''' confirmed with OK.
     ''' </summary>
-    Private SeletectedPCDVersionStorage As PCDVersionView
+    Private SelectedPCDVersionStorage As PCDVersionView
     Private CutOrCopiedPCDVersionStorage As PCDVersionView
     ''' <summary>
     ''' This is Nothing until a colour dialog has ended through OK or Cancel. After that it keeps
@@ -119,7 +119,7 @@ Public Class StarterViewModel
                 ' PCDVersion, in the same order, so that the index in PCDVersions is also the
                 ' index in the view list.
                 SelectedPCDVersionView = PCDVersionViewList.Item(Me.PCDVersions.IndexOf(SelectedPCDVersion))
-                SeletectedPCDVersionStorage = SelectedPCDVersionView
+                SelectedPCDVersionStorage = SelectedPCDVersionView
             End If
 
             ' SettingsWriter is created only here. Members that save settings, such as the
@@ -150,7 +150,7 @@ Public Class StarterViewModel
 
     End Sub
 
-#Region "Properties Standart Versions"
+#Region "Properties Standard Versions"
 
     Private _TopMost As Boolean = True
     Public Property TopMost() As Boolean
@@ -191,7 +191,7 @@ Public Class StarterViewModel
     Public Property WaitForLaunchOfPCDViewModel As WaitForLaunchOfPCDViewModel
     Public Property WartenAufPCDFensterPresenter As WartenAufPCDFensterViewModel
 
-#End Region 'Properties Standart Versions end
+#End Region 'Properties Standard Versions end
 
 #Region "Properties Setup Versions"
 
@@ -209,14 +209,14 @@ Public Class StarterViewModel
     End Property
 
 
-    Private _IsValidStandarVersionsdFileAssigned As Boolean = False
-    Public Property IsValidStandarVersionsdFileAssigned As Boolean
+    Private _IsValidStandardVersionsFileAssigned As Boolean = False
+    Public Property IsValidStandardVersionsFileAssigned As Boolean
         Get
-            Return _IsValidStandarVersionsdFileAssigned
+            Return _IsValidStandardVersionsFileAssigned
         End Get
         Set(value As Boolean)
-            _IsValidStandarVersionsdFileAssigned = value
-            OnPropertyChanged("IsValidStandarVersionsdFileAssigned")
+            _IsValidStandardVersionsFileAssigned = value
+            OnPropertyChanged("IsValidStandardVersionsFileAssigned")
         End Set
     End Property
 
@@ -575,13 +575,13 @@ Public Class StarterViewModel
     Private Sub ValidateStandardVersionsFile()
         Dim sMessageHeader = String.Format("{0} - {1}", ConstClassName, "ValidateStandardVersionsFile")
         Try
-            IsValidStandarVersionsdFileAssigned = False
+            IsValidStandardVersionsFileAssigned = False
             LocalizedMenuItemHeaderUseStandardVersionsFile = Localize.MenuItem.UseStandardFile
             If Settings Is Nothing OrElse String.IsNullOrEmpty(Settings.StandardVersionsFile) Then Exit Sub
 
             FileInfoStandardVersionsFile = New FileInfo(Settings.StandardVersionsFile)
             If FileInfoStandardVersionsFile.Exists Then
-                IsValidStandarVersionsdFileAssigned = True
+                IsValidStandardVersionsFileAssigned = True
                 LocalizedMenuItemHeaderUseStandardVersionsFile = String.Format("{0} ({1})", LocalizedMenuItemHeaderUseStandardVersionsFile, FileInfoStandardVersionsFile.Name)
             End If
         Catch ex As Exception
@@ -705,7 +705,7 @@ Public Class StarterViewModel
 
 #End Region 'Methods end
 
-#Region "Commands Standart Versions"
+#Region "Commands Standard Versions"
 
     Public ReadOnly Property SelectGermanLanguageCommand As RelayCommand
         Get
@@ -775,8 +775,8 @@ Public Class StarterViewModel
 
                                                                        ' Both wait windows are requested before the launch
                                                                        ' starts.
-                                                                       Dim aMessageWaitfForLaunchWindows = New Messages.WaitForLaunchWindow.CreateWindowInstance(Me)
-                                                                       WeakReferenceMessenger.Default.Send(aMessageWaitfForLaunchWindows)
+                                                                       Dim aMessageWaitForLaunchWindows = New Messages.WaitForLaunchWindow.CreateWindowInstance(Me)
+                                                                       WeakReferenceMessenger.Default.Send(aMessageWaitForLaunchWindows)
 
                                                                        Dim ShowInstanceOfWartenAufPCDFenster = New Messages.WartenAufPCDFenster.CreateWindowInstance(Me)
                                                                        WeakReferenceMessenger.Default.Send(ShowInstanceOfWartenAufPCDFenster)
@@ -880,9 +880,9 @@ Public Class StarterViewModel
                         End If
 
                         ' The Windows Forms screen data is used only for the trace lines below.
-                        Dim PrimarySreen As System.Drawing.Rectangle = Forms.Screen.PrimaryScreen.WorkingArea
+                        Dim PrimaryScreen As System.Drawing.Rectangle = Forms.Screen.PrimaryScreen.WorkingArea
                         Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "ArbeitsBereich", ArbeitsBereich.Left, ArbeitsBereich.Top, ArbeitsBereich.Width, ArbeitsBereich.Height))
-                        Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "PrimaryScreen", PrimarySreen.Left, PrimarySreen.Top, PrimarySreen.Width, PrimarySreen.Height))
+                        Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "PrimaryScreen", PrimaryScreen.Left, PrimaryScreen.Top, PrimaryScreen.Width, PrimaryScreen.Height))
                         Trace.WriteLine(String.Format("{0} {1}: Left={2}, Top={3}, Width={4}, Height={5}", sMessageHeader, "MainWindow", MainWindow.Left, MainWindow.Top, MainWindow.Width, MainWindow.Height))
 
                         Trace.WriteLine(String.Format("{0} {1}:{2}", sMessageHeader, "StarterPresenter.Top", Me.Top))
@@ -962,8 +962,7 @@ Public Class StarterViewModel
                                                                Try
                                                                    Trace.WriteLine(sMessageHeader)
                                                                    'save color in case of cancel
-                                                                   Dim saveColor As Color = New Color()
-                                                                   saveColor = Me.SelectedColor
+                                                                   Dim saveColor As Color = Me.SelectedColor
 
                                                                    Dim message As New Starter.Presentation.Messages.StarterWindow.SelectColorMessage(Me, Me.DialogResultSelectColorWindow)
                                                                    WeakReferenceMessenger.Default.Send(message)
@@ -1030,7 +1029,7 @@ Public Class StarterViewModel
 
     Private ReadOnly _CommandWindowContentRendered As RelayCommand(Of EventArgs) = New RelayCommand(Of EventArgs)(AddressOf OnCommandWindowContentRendered)
     ''' <summary>
-    ''' Handles Window.ContentRadered
+    ''' Handles Window.ContentRendered
     ''' </summary>
     Public ReadOnly Property CommandWindowContentRendered As Starter.PresentationHelper.RelayCommand(Of EventArgs)
         Get
@@ -1052,7 +1051,7 @@ Public Class StarterViewModel
         End Try
     End Sub
 
-#End Region 'Commands Standart Versions end
+#End Region 'Commands Standard Versions end
 
 #Region "Commands Setup Versions"
 
@@ -1105,7 +1104,7 @@ Public Class StarterViewModel
                                                                 Try
                                                                     ' The current selection is remembered so that OK in
                                                                     ' setup can restore it.
-                                                                    SeletectedPCDVersionStorage = SelectedPCDVersionView
+                                                                    SelectedPCDVersionStorage = SelectedPCDVersionView
 
                                                                     Dim message As New Messages.StarterWindow.ShowInstanceOfSetupVersionsWindow(Me)
                                                                     WeakReferenceMessenger.Default.Send(message)
@@ -1140,14 +1139,13 @@ Public Class StarterViewModel
                                                                       ' list, so moves made in the setup window become the
                                                                       ' stored order.
                                                                       PCDVersions = New PCDVersions(VersionList)
-                                                                      Dim sdWriter As XMLVersionWriter
-                                                                      sdWriter = New XMLVersionWriter
+                                                                      Dim sdWriter As New XMLVersionWriter
                                                                       sdWriter.SerializePcdmisVersionsToXMLFile(PCDVersions)
                                                                       ' The selection saved when setup opened is restored
                                                                       ' here, and the setter recomputes the last-used
                                                                       ' index against the reordered list. If that entry was
                                                                       ' removed in setup, the first entry is selected.
-                                                                      If SeletectedPCDVersionStorage IsNot Nothing Then SelectedPCDVersionView = If(PCDVersionViewList.Contains(SeletectedPCDVersionStorage), SeletectedPCDVersionStorage, PCDVersionViewList.FirstOrDefault)
+                                                                      If SelectedPCDVersionStorage IsNot Nothing Then SelectedPCDVersionView = If(PCDVersionViewList.Contains(SelectedPCDVersionStorage), SelectedPCDVersionStorage, PCDVersionViewList.FirstOrDefault)
                                                                       Dim message = New Messages.SetupStarterWindow.CloseDialogMessage("Close")
                                                                       WeakReferenceMessenger.Default.Send(message)
 
@@ -1382,9 +1380,8 @@ Public Class StarterViewModel
                                                                       ' then. This command's CanExecute is always True, so
                                                                       ' IsPastePCDVersionViewAvailable is the flag that
                                                                       ' tells the UI whether a paste is possible.
-                                                                      Dim ClonedPcdVersion As Object
-                                                                      ClonedPcdVersion = CutOrCopiedPCDVersionStorage.PCDVersion.Clone
-                                                                      Dim ClonedPcdVersionView As PCDVersionView = New PCDVersionView(CType(ClonedPcdVersion, PCDVersion), Me)
+                                                                      Dim ClonedPcdVersion = CType(CutOrCopiedPCDVersionStorage.PCDVersion.Clone, PCDVersion)
+                                                                      Dim ClonedPcdVersionView As PCDVersionView = New PCDVersionView(ClonedPcdVersion, Me)
                                                                       Dim idx As Integer = PCDVersionViewList.IndexOf(SelectedPCDVersionView)
                                                                       PCDVersionViewList.Insert(idx + 1, ClonedPcdVersionView)
                                                                       SelectedPCDVersionView = PCDVersionViewList.Item(idx + 1)
@@ -1452,8 +1449,6 @@ Public Class StarterViewModel
                                                                              Dim sMessageHeader = String.Format("{0} - {1}", ConstClassName, "CommandAssignStandardVersionsFile")
                                                                              Try
                                                                                  Dim dlgVersion As New Microsoft.Win32.OpenFileDialog()
-
-                                                                                 dlgVersion = New Microsoft.Win32.OpenFileDialog()
                                                                                  Dim AllFiles As String = Localize.FileDialog.AllFiles
                                                                                  Dim Filter As String = Localize.FileDialog.Filter
                                                                                  ' The dialog opens in the folder of the current
