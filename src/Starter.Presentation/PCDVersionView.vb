@@ -337,10 +337,10 @@ Public Class PCDVersionView
                                              ' exists, given as its full name with a trailing
                                              ' backslash.
                                              If Not String.IsNullOrEmpty(ProbeDir) Then
-                                                 Dim sOrdnername As New DirectoryInfo(ProbeDir)
-                                                 If sOrdnername.Exists Then
+                                                 Dim _Ordner As New DirectoryInfo(ProbeDir)
+                                                 If _Ordner.Exists Then
                                                      _Dlg.SelectedPath =
-                                                         sOrdnername.FullName & "\"
+                                                         _Ordner.FullName & "\"
                                                  End If
                                              End If
                                              Dim _Result = _Dlg.ShowDialog()
@@ -376,10 +376,10 @@ Public Class PCDVersionView
                                                         .Description = Localize.FileDialog.TitleSelectMessprogrammFolder,
                                                         .UseDescriptionForTitle = True}
                                              If Not String.IsNullOrEmpty(PPDir) Then
-                                                 Dim sOrdnername As New DirectoryInfo(PPDir)
-                                                 If sOrdnername.Exists Then
+                                                 Dim _Ordner As New DirectoryInfo(PPDir)
+                                                 If _Ordner.Exists Then
                                                      _Dlg.SelectedPath =
-                                                         sOrdnername.FullName & "\"
+                                                         _Ordner.FullName & "\"
                                                  End If
                                              End If
                                              Dim _Result = _Dlg.ShowDialog()
@@ -412,10 +412,10 @@ Public Class PCDVersionView
                                                         .Description = Localize.FileDialog.TitleSelectUnterprogrammFolder,
                                                         .UseDescriptionForTitle = True}
                                              If Not String.IsNullOrEmpty(SubProgDir) Then
-                                                 Dim sOrdnername As New DirectoryInfo(SubProgDir)
-                                                 If sOrdnername.Exists Then
+                                                 Dim _Ordner As New DirectoryInfo(SubProgDir)
+                                                 If _Ordner.Exists Then
                                                      _Dlg.SelectedPath =
-                                                         sOrdnername.FullName & "\"
+                                                         _Ordner.FullName & "\"
                                                  End If
                                              End If
                                              Dim _Result = _Dlg.ShowDialog()
@@ -450,10 +450,10 @@ Public Class PCDVersionView
                                                         .Description = Localize.FileDialog.TitleSelectEinstellungenFolder,
                                                         .UseDescriptionForTitle = True}
                                              If Not String.IsNullOrEmpty(SettingsDir) Then
-                                                 Dim sOrdnername As New DirectoryInfo(SettingsDir)
-                                                 If sOrdnername.Exists Then
+                                                 Dim _Ordner As New DirectoryInfo(SettingsDir)
+                                                 If _Ordner.Exists Then
                                                      _Dlg.SelectedPath =
-                                                         sOrdnername.FullName & "\"
+                                                         _Ordner.FullName & "\"
                                                  End If
                                              End If
                                              Dim _Result = _Dlg.ShowDialog()
@@ -486,7 +486,7 @@ Public Class PCDVersionView
 
                                              Dim _FilterFiles = Localize.FileDialog.FilterShellCommandFile
                                              Dim _FilterAllFiles = Localize.FileDialog.FilterAllFiles
-                                             Dim _Ordnername As String = CommandFile
+                                             Dim _Dateiname As String = CommandFile
 
                                              _Dlg.Title = Localize.FileDialog.TitleSelectShellCommandFile
                                              _Dlg.CheckFileExists = True
@@ -498,9 +498,9 @@ Public Class PCDVersionView
 
                                              ' The start folder is taken from the current command
                                              ' file only when that file exists.
-                                             If File.Exists(_Ordnername) Then
-                                                 Dim sFile As New FileInfo(_Ordnername)
-                                                 _Dlg.InitialDirectory = sFile.DirectoryName
+                                             If File.Exists(_Dateiname) Then
+                                                 Dim _File As New FileInfo(_Dateiname)
+                                                 _Dlg.InitialDirectory = _File.DirectoryName
                                              End If
                                              Dim _Result = _Dlg.ShowDialog
                                              If Not _Result = True Then
@@ -722,13 +722,13 @@ Public Class PCDVersionView
                     ' InstallDir holds the path of the selected executable file, so it is tested
                     ' as a file, not a folder. A path with invalid syntax and a missing file give
                     ' the same message.
-                    Dim sOrdnername As String = value.ToString()
-                    If String.IsNullOrEmpty(sOrdnername) Then
+                    Dim sDateiname As String = value.ToString()
+                    If String.IsNullOrEmpty(sDateiname) Then
                         results.Clear()
-                    ElseIf Not IsValidFilePath(sOrdnername) Then
+                    ElseIf Not IsValidFilePath(sDateiname) Then
                         Dim errorMessage As String = $"""{value.ToString()}"" - {Localize.Validation.DateiNichtVorhanden}"
                         results.Add(New ValidationResult(errorMessage))
-                    ElseIf Not IO.File.Exists(sOrdnername) Then
+                    ElseIf Not IO.File.Exists(sDateiname) Then
                         Dim errorMessage As String = $"""{value.ToString()}"" - {Localize.Validation.DateiNichtVorhanden}"
                         results.Add(New ValidationResult(errorMessage))
                     Else

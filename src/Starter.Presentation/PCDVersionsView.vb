@@ -27,10 +27,10 @@ Inherits MTObservableCollection(Of PCDVersionView)
             '-> VM übernehmen
             StarterViewModel = _StarterViewModel
 
-            '-> PCDVersinsView-Objekte hinzufügen
+            '-> PCDVersionView-Objekte hinzufügen
             Dim PCDVersionViewList = StarterViewModel.GetPCDVersionViewList()
-            For Each pcdVersion As PCDVersionView In PCDVersionViewList
-                Me.Add(pcdVersion)
+            For Each versionView As PCDVersionView In PCDVersionViewList
+                Me.Add(versionView)
             Next
 
             '-> SelectedPCDVersionView setzen
