@@ -101,11 +101,10 @@ Class LaunchPCD
             ' Upper-cased so the PCDLRN.EXE test ignores case.
             Dim PCDExecutableName As String = PCDFile.Name.ToUpper
             SelectedPCDVersion.FullPathToExecutable = PathToPCDExecutable
-            Dim PCDStartupParameters As String = PathToPCDExecutable & " " & SelectedPCDVersion.StartupOptions
 
-            Dim ClsPCDInfo As New ClsPCDInfo(PathToPCDExecutable)
+            Dim PCDInfo As New ClsPCDInfo(PathToPCDExecutable)
             ' An unsupported version stops here, before any command runs or any file is copied.
-            If Not ClsPCDInfo.IsSupportedVersion Then Throw New Exception($"{PathToPCDExecutable} - not supported")
+            If Not PCDInfo.IsSupportedVersion Then Throw New Exception($"{PathToPCDExecutable} - not supported")
 
             ' if PCDlrn.exe then test if pcd process is runnig
             If PCDExecutableName.Contains("PCDLRN.EXE") Then
@@ -158,23 +157,20 @@ Class LaunchPCD
                     Using MachineFileInputStream As New FileStream(path:=MachineFile, mode:=FileMode.Open, access:=FileAccess.Read, share:=FileShare.Read)
                         Using MachineFileStreamReader As New StreamReader(MachineFileInputStream)
                             While Not MachineFileStreamReader.EndOfStream
-                                Dim _SingleMachineFileLine As String = ""
-                                _SingleMachineFileLine = MachineFileStreamReader.ReadLine()
-                                Dim SingleMachineFileLine As String = _SingleMachineFileLine
-                                SingleMachineFileLine.Trim()
+                                Dim SingleMachineFileLine As String = MachineFileStreamReader.ReadLine()
                                 ' Skips comment lines starting with "#", empty lines, and lines beginning
                                 ' with a space, tab or control character. Commands must start in the first
                                 ' column.
-                                If Not SingleMachineFileLine.StartsWith("#") And Not _SingleMachineFileLine.StartsWith(" ") And Not _SingleMachineFileLine.StartsWith(vbTab) And Not _SingleMachineFileLine.StartsWith(Chr(13)) And Not _SingleMachineFileLine.StartsWith(Chr(0)) And Not _SingleMachineFileLine.StartsWith(Chr(10)) And Not _SingleMachineFileLine.StartsWith(Chr(11)) And SingleMachineFileLine.Length > 0 Then
+                                If Not SingleMachineFileLine.StartsWith("#") And Not SingleMachineFileLine.StartsWith(" ") And Not SingleMachineFileLine.StartsWith(vbTab) And Not SingleMachineFileLine.StartsWith(Chr(13)) And Not SingleMachineFileLine.StartsWith(Chr(0)) And Not SingleMachineFileLine.StartsWith(Chr(10)) And Not SingleMachineFileLine.StartsWith(Chr(11)) And SingleMachineFileLine.Length > 0 Then
                                     ' The prefix is case-sensitive and needs the trailing space. For
                                     ' example "$POSTPROCESS copy a b" queues "copy a b" to run after the
                                     ' launch.
-                                    If _SingleMachineFileLine.StartsWith("$POSTPROCESS ") Then
-                                        Dim PostProcessCommandLine As String = _SingleMachineFileLine.Replace("$POSTPROCESS ", "")
+                                    If SingleMachineFileLine.StartsWith("$POSTPROCESS ") Then
+                                        Dim PostProcessCommandLine As String = SingleMachineFileLine.Replace("$POSTPROCESS ", "")
                                         ShellCommandsToPostProcessed.Add(PostProcessCommandLine)
                                     Else
                                         ' Every other line runs before the launch, in file order.
-                                        PreProcessCommandLines.Add(_SingleMachineFileLine)
+                                        PreProcessCommandLines.Add(SingleMachineFileLine)
                                     End If
                                 End If
                             End While
@@ -220,11 +216,11 @@ Class LaunchPCD
 
 
             ' Create version file for PCDLRN.EXE and copy all user files
-            Dim SchreibeStarterPfadeJson As ClsSchreibeStarterPfade = New ClsSchreibeStarterPfade(ClsPCDInfo, SelectedPCDVersion)
-            Dim copyUserFilesToServer As New clsKopierePCDUserFiles(ClsPCDInfo, SelectedPCDVersion, Localize)
+            Dim SchreibeStarterPfadeJson As ClsSchreibeStarterPfade = New ClsSchreibeStarterPfade(PCDInfo, SelectedPCDVersion)
+            Dim copyUserFiles As New clsKopierePCDUserFiles(PCDInfo, SelectedPCDVersion, Localize)
             ' User files are copied on this thread before the worker starts, so the launch waits
             ' for the copy.
-            copyUserFilesToServer.KopiereAlleUserDateien()
+            copyUserFiles.KopiereAlleUserDateien()
 
             ' A new worker is created on every call, so handlers are never attached twice.
             AddHandler AsyncWorker.ProgressChanged, AddressOf Me.bwAsync_ProgressChanged
@@ -322,10 +318,8 @@ Class LaunchPCD
     ''' </summary>
     Private Sub bwAsync_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         Try
-            Dim err As Object = e.Error
-            If err IsNot Nothing Then
-                Dim ex As Exception = TryCast(err, Exception)
-                MessageBox.Show(If(ex IsNot Nothing, ex.Message, err.ToString()))
+            If e.Error IsNot Nothing Then
+                MessageBox.Show(e.Error.Message)
             ElseIf Not e.Cancelled Then
                 Start_DispatcherTimer_PCD()
                 Start_DispatcherTimer_MaxLaunchTimeExceeded()
