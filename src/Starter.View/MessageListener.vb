@@ -20,7 +20,7 @@ Public Class MessageListener
 
 
     '*****************************************************************************
-#Region "Atribute"
+#Region "Attribute"
     ''' <summary>
     ''' WorkArea is a Rect value copied once when the listener is built. Later changes of the work
     ''' area, such as a moved taskbar, are not seen by the handlers.
@@ -32,7 +32,7 @@ Public Class MessageListener
     ''' </summary>
     Private Const ConstClassName As String = "MessageListener"
 
-#End Region ' Atribute
+#End Region ' Attribute
     '*****************************************************************************
 
     '*****************************************************************************
@@ -92,7 +92,6 @@ Public Class MessageListener
                                                                                                             Dim proc As String = String.Format("{0} - {1}", ConstClassName, NameOf(Starter.Presentation.Messages.WaitForLaunchWindow.CreateWindowInstance))
                                                                                                             Try
 
-                                                                                                                Dim count_Win = Application.Current.Windows.OfType(Of WaitForLaunchOfPCDWindow)().Count
                                                                                                                 'Nur einmal erlauben
                                                                                                                 Dim window = Application.Current.Windows.OfType(Of WaitForLaunchOfPCDWindow)().SingleOrDefault
                                                                                                                 ' A repeated message while a wait window exists does
@@ -103,7 +102,7 @@ Public Class MessageListener
                                                                                                                     ' the recount below is expected to be exactly 1.
                                                                                                                     Dim win As New WaitForLaunchOfPCDWindow(msg.StarterViewModel)
 
-                                                                                                                    count_Win = Application.Current.Windows.OfType(Of WaitForLaunchOfPCDWindow)().Count
+                                                                                                                    Dim count_Win = Application.Current.Windows.OfType(Of WaitForLaunchOfPCDWindow)().Count
                                                                                                                     'Sicherheitscheck: mehr geht nicht !
                                                                                                                     If count_Win <> 1 Then
                                                                                                                         Throw New Exception(String.Format("{0} - more than one window instance present", NameOf(Starter.Presentation.Messages.WaitForLaunchWindow.CreateWindowInstance)))
@@ -124,7 +123,6 @@ Public Class MessageListener
                                                                                                             Dim proc As String = String.Format("{0} - {1}", ConstClassName, NameOf(Starter.Presentation.Messages.WartenAufPCDFenster.CreateWindowInstance))
                                                                                                             Try
 
-                                                                                                                Dim count_Win = Application.Current.Windows.OfType(Of WartenAufPCDFenster)().Count
                                                                                                                 ' If two of these windows exist, SingleOrDefault
                                                                                                                 ' throws and the failure ends in the message box
                                                                                                                 ' below.
@@ -136,7 +134,7 @@ Public Class MessageListener
                                                                                                                     win.DataContext = msg.StarterViewModel.WartenAufPCDFensterPresenter
 
                                                                                                                     'Kontrollcheck
-                                                                                                                    count_Win = Application.Current.Windows.OfType(Of WartenAufPCDFenster)().Count
+                                                                                                                    Dim count_Win = Application.Current.Windows.OfType(Of WartenAufPCDFenster)().Count
                                                                                                                     'Sicherheitscheck: mehr geht nicht !
                                                                                                                     If count_Win <> 1 Then
                                                                                                                         Throw New Exception(String.Format("{0} - more than one window instance present", NameOf(Starter.Presentation.Messages.WartenAufPCDFenster.CreateWindowInstance)))
@@ -207,7 +205,7 @@ Public Class MessageListener
                                                                  End If
                                                              End Try
                                                          End Sub)
-        'wir mehr als einmal aufgerufen
+        'wird mehr als einmal aufgerufen
         Messenger.Register(Of WindowSizeChangeMessage)(Me, Sub(r, msg)
 
                                                                Dim proc As String = String.Format("{0} - {1}", ConstClassName, NameOf(WindowSizeChangeMessage))

@@ -42,14 +42,14 @@ Private Sub InitMessenger()
        Me,
        Sub(r, msg)
            Dim NewArbeitsBereich As Rect = SystemParameters.WorkArea
-           Dim SetupVersionsWindows = Application.Current.Windows.OfType(Of SetupVersionsWindow).SingleOrDefault()
-           If SetupVersionsWindows IsNot Nothing Then
+           Dim SetupVersionsWindow = Application.Current.Windows.OfType(Of SetupVersionsWindow).SingleOrDefault()
+           If SetupVersionsWindow IsNot Nothing Then
                ' Left and Width are set while still maximized, then the state drops to Normal. Top
                ' and Height are left unchanged.
-               If SetupVersionsWindows.WindowState = WindowState.Maximized Then
-                   SetupVersionsWindows.Left = NewArbeitsBereich.Left
-                   SetupVersionsWindows.Width = NewArbeitsBereich.Width
-                   SetupVersionsWindows.WindowState = WindowState.Normal
+               If SetupVersionsWindow.WindowState = WindowState.Maximized Then
+                   SetupVersionsWindow.Left = NewArbeitsBereich.Left
+                   SetupVersionsWindow.Width = NewArbeitsBereich.Width
+                   SetupVersionsWindow.WindowState = WindowState.Normal
                End If
                ' Flushes the dispatcher so the layout change is applied before the sender goes on.
                DoEvents() ' ohne DoEvents geht es nicht, erstaunlich! 

@@ -31,9 +31,9 @@ Private Sub InitMessenger()
             MainWindow.Cursor = msg.Cursor
         End If
         ' SingleOrDefault throws if two instances of this window type are open.
-        Dim IWaitForLaunchOfPCDViewWindow = Application.Current.Windows.OfType(Of WaitForLaunchOfPCDWindow).SingleOrDefault()
-        If IWaitForLaunchOfPCDViewWindow IsNot Nothing Then
-            IWaitForLaunchOfPCDViewWindow.Cursor = msg.Cursor
+        Dim waitWindow = Application.Current.Windows.OfType(Of WaitForLaunchOfPCDWindow).SingleOrDefault()
+        If waitWindow IsNot Nothing Then
+            waitWindow.Cursor = msg.Cursor
         End If
        End Sub)
 
@@ -44,9 +44,9 @@ Private Sub InitMessenger()
         If MainWindow IsNot Nothing Then
             MainWindow.Cursor = msg.Cursor
         End If
-        Dim IWaitForLaunchOfPCDViewWindow = Application.Current.Windows.OfType(Of WartenAufPCDFenster).SingleOrDefault()
-        If IWaitForLaunchOfPCDViewWindow IsNot Nothing Then
-            IWaitForLaunchOfPCDViewWindow.Cursor = msg.Cursor
+        Dim waitWindow = Application.Current.Windows.OfType(Of WartenAufPCDFenster).SingleOrDefault()
+        If waitWindow IsNot Nothing Then
+            waitWindow.Cursor = msg.Cursor
         End If
        End Sub)
 
@@ -60,8 +60,8 @@ Private Sub InitMessenger()
     Messenger.Register(Of Starter.Presentation.Messages.WartenAufPCDFenster.CloseDialogMessage)(
     Me,
     Sub()
-        Dim WaitForLaunchOfPCDWindow = Application.Current.Windows.OfType(Of WartenAufPCDFenster).SingleOrDefault()
-        WaitForLaunchOfPCDWindow?.Close()
+        Dim WartenAufPCDFenster = Application.Current.Windows.OfType(Of WartenAufPCDFenster).SingleOrDefault()
+        WartenAufPCDFenster?.Close()
        End Sub)
 
     Messenger.Register(Of ShowDialogMessage)(
@@ -75,8 +75,8 @@ Private Sub InitMessenger()
     Messenger.Register(Of Starter.Presentation.Messages.WartenAufPCDFenster.ShowDialogMessage)(
     Me,
     Sub()
-        Dim WaitForLaunchOfPCDWindow = Application.Current.Windows.OfType(Of WartenAufPCDFenster).SingleOrDefault()
-        WaitForLaunchOfPCDWindow?.Show()
+        Dim WartenAufPCDFenster = Application.Current.Windows.OfType(Of WartenAufPCDFenster).SingleOrDefault()
+        WartenAufPCDFenster?.Show()
        End Sub)
 
 End Sub

@@ -25,19 +25,19 @@ Public Class WartenAufPCDFenster
 
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 
-        AddHandler Me.SourceInitialized, AddressOf ShellView_SourceInitialized
+        AddHandler Me.SourceInitialized, AddressOf WartenAufPCDFenster_SourceInitialized
 
     End Sub
 
-#Region "Window press button round HEX"
+#Region "Rounded window corners"
 
     ''' <summary>
     ''' Corner rounding needs a native handle, which only exists from SourceInitialized on, not in
     ''' the constructor.
     ''' </summary>
-    Private Sub ShellView_SourceInitialized(sender As Object, e As EventArgs)
-        Dim SourceInit As WindowInteropHelper = New WindowInteropHelper(Me)
-        Dim hwnd As IntPtr = SourceInit.Handle
+    Private Sub WartenAufPCDFenster_SourceInitialized(sender As Object, e As EventArgs)
+        Dim interopHelper As WindowInteropHelper = New WindowInteropHelper(Me)
+        Dim hwnd As IntPtr = interopHelper.Handle
         If hwnd = IntPtr.Zero Then
             ' handle nicht gesetzt
         Else

@@ -32,17 +32,16 @@ Namespace Converter
                 End If
 
                 ' ObjectValue required
-                Dim modul As Global.System.Globalization.CultureInfo = TryCast(value, Globalization.CultureInfo)
-                If modul Is Nothing Then
+                Dim valueCulture As Global.System.Globalization.CultureInfo = TryCast(value, Globalization.CultureInfo)
+                If valueCulture Is Nothing Then
                     ' Only CultureInfo values can match. Any other value, or Nothing, gives False.
                     Return False
                 End If
 
                 ' Ausgabe
-                Dim current As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
                 ' Ordinal, case-sensitive comparison with the culture name. "de-DE" matches
                 ' "de-DE", but "de-de" and "de" do not.
-                If String.Equals(para, modul.Name) Then
+                If String.Equals(para, valueCulture.Name) Then
                     re = True
                 End If
 
