@@ -24,7 +24,7 @@ Public Class Localize
     Private _Progress As LocalizeProgress
     Private _Message As LocalizeMessage
     Private _Title As LocalizeTitle
-    Private _MenuItem As LocalizeMenutItem
+    Private _MenuItem As LocalizeMenuItem
     Private _FileDialog As LocalizeFileDialog
     Private _Header As LocalizeHeader
     Private _Text As LocalizeText
@@ -43,7 +43,7 @@ Public Class Localize
             Progress = New LocalizeProgress()
             Message = New LocalizeMessage()
             Title = New LocalizeTitle()
-            MenuItem = New LocalizeMenutItem()
+            MenuItem = New LocalizeMenuItem()
             FileDialog = New LocalizeFileDialog()
             Header = New LocalizeHeader()
             Text = New LocalizeText()
@@ -103,11 +103,11 @@ Public Class Localize
         End Set
     End Property
     '| ----------------------------------------------------------------------------------------------- |
-    Public Property MenuItem() As LocalizeMenutItem
+    Public Property MenuItem() As LocalizeMenuItem
         Get
             Return _MenuItem
         End Get
-        Set(ByVal value As LocalizeMenutItem)
+        Set(ByVal value As LocalizeMenuItem)
             _MenuItem = value
         End Set
     End Property
@@ -168,9 +168,6 @@ Public Class LocalizeButtons
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeButtons")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property Close As String
@@ -235,9 +232,6 @@ Public Class LocalizeFileDialog
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeElse")
-        '
     End Sub
     '| ----------------------------------------------------------------------------------------------- |
     Public ReadOnly Property AllFiles As String
@@ -330,9 +324,6 @@ Public Class LocalizeHeader
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeElse")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property PCDVersionGroupBox As String
@@ -380,13 +371,10 @@ End Class
 ' ----------------------------------------------------------------------------------------------- 
 ' ----------------------------------------------------------------------------------------------- 
 ' ----------------------------------------------------------------------------------------------- 
-Public Class LocalizeMenutItem
+Public Class LocalizeMenuItem
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeMenutItem")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property SetupStarter As String
@@ -457,7 +445,7 @@ Public Class LocalizeMenutItem
         End Get
     End Property
     ' ----------------------------------------------------------------------------------------------- 
-    Public ReadOnly Property Portugisisch As String
+    Public ReadOnly Property Portugiesisch As String
         Get
             ' The key name and the property name are independent; only the key decides which
             ' resource entry is returned.
@@ -497,9 +485,6 @@ Public Class LocalizeMessage
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeMessage")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property ErrorPCDIsRunningAlready As String
@@ -579,9 +564,6 @@ Public Class LocalizeProgress
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeProgress")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property PCDIsLaunchingPleaseWait As String
@@ -601,9 +583,6 @@ Public Class LocalizeText
 
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeElse")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property Browse As String
@@ -684,9 +663,6 @@ End Class
 Public Class LocalizeTitle
     ' ----------------------------------------------------------------------------------------------- 
     Public Sub New()
-        '
-        Dim sProcedureName As String = String.Format("{0} - Sub New()", "LocalizeElse")
-        '
     End Sub
     ' ----------------------------------------------------------------------------------------------- 
     Public ReadOnly Property Setup As String

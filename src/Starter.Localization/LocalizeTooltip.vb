@@ -4,9 +4,6 @@
 ''' </summary>
 Public Class LocalizeTooltip
     Public Sub New()
-        Dim sModulName As String = "LocalizeElse"
-        String.Format("{0} - Sub New()", sModulName)
-
     End Sub
     Public ReadOnly Property Öffnen As String
         Get

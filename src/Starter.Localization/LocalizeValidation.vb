@@ -4,9 +4,6 @@
 ''' </summary>
 Public Class LocalizeValidation
     Public Sub New()
-        Dim sModulName As String = "LocalizeElse"
-        String.Format("{0} - Sub New()", sModulName)
-
     End Sub
     Public ReadOnly Property FührendeLeerzeichenNichtZulässig As String
         Get

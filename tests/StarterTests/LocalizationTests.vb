@@ -17,7 +17,7 @@ Public Class LocalizationTests
 
     Private Shared Function Groups() As Object()
         Return {Uninitialized(Of LocalizeButtons)(), Uninitialized(Of LocalizeProgress)(), Uninitialized(Of LocalizeMessage)(), Uninitialized(Of LocalizeTitle)(),
-                Uninitialized(Of LocalizeMenutItem)(), Uninitialized(Of LocalizeFileDialog)(), Uninitialized(Of LocalizeHeader)(), Uninitialized(Of LocalizeText)(),
+                Uninitialized(Of LocalizeMenuItem)(), Uninitialized(Of LocalizeFileDialog)(), Uninitialized(Of LocalizeHeader)(), Uninitialized(Of LocalizeText)(),
                 Uninitialized(Of LocalizeTooltip)(), Uninitialized(Of LocalizeValidation)()}
     End Function
 
