@@ -74,8 +74,6 @@ namespace Starter.DataAccessCopyPCDFiles
 
             bool boRet = false;
 
-            var FileVersion = PCDInfo.PcdFileVersionInfo;
-
             string strMessage = Localize.Message.MessageErrorCopyUserFiles;
             string strCaption = string.Format("{0} - {1}", SelectedPCDVersion.VersionsName,Localize.Message.CaptionCopyUserFiles);
 

@@ -196,11 +196,11 @@ Namespace SimplePropertyGrid
             End Select
             ' Materialised before _allEntries is cleared. lOrdered is a lazy query over that same
             ' list, and in Declaration mode it is the list itself.
-            Dim lOrderdItems = lOrdered.ToList()
+            Dim lOrderedItems = lOrdered.ToList()
 
             ' Now sort
             _allEntries.Clear()
-            _allEntries.AddRange(lOrderdItems)
+            _allEntries.AddRange(lOrderedItems)
         End Sub
 
         Private Sub Refilter()

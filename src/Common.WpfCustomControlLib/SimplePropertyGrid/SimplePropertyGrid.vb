@@ -467,8 +467,8 @@ Public Class SimplePropertyGrid
             Dim created = New ObservableCollection(Of String)()
             For Each vc As PropertyCategoryGroup In Groups
                 ' For the toggled group, take its state before the toggle.
-                Dim always = If(vc Is g, Not g.IsExpanded, vc.IsExpanded)
-                If always AndAlso Not created.Contains(vc.Name) Then
+                Dim wasExpanded = If(vc Is g, Not g.IsExpanded, vc.IsExpanded)
+                If wasExpanded AndAlso Not created.Contains(vc.Name) Then
                     created.Add(vc.Name)
                 End If
             Next
