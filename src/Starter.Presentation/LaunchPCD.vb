@@ -106,7 +106,7 @@ Class LaunchPCD
             ' An unsupported version stops here, before any command runs or any file is copied.
             If Not PCDInfo.IsSupportedVersion Then Throw New Exception($"{PathToPCDExecutable} - not supported")
 
-            ' if PCDlrn.exe then test if pcd process is runnig
+            ' if PCDlrn.exe then test if pcd process is running
             If PCDExecutableName.Contains("PCDLRN.EXE") Then
 
                 If IsPCDProcessRunning() Then

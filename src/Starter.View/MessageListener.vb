@@ -336,7 +336,7 @@ Public Class MessageListener
                                                                         End Try
                                                                     End Sub)
 
-        'Ereignisbehandlung auf Maintainance-Request des Presenters der SelectVersionsTable Ansicht
+        'Ereignisbehandlung auf Maintenance-Request des Presenters der SelectVersionsTable Ansicht
         Messenger.Register(Of ShowInstanceOfSetupVersionsWindow)(Me, Sub(r, msg)
 
                                                                          ' This handler has no Try block, so any exception
